@@ -9,7 +9,7 @@ Imports System.Text
 Public Class Form4
     Private Declare Auto Function FindWindow Lib "user32.dll" _
        Alias "FindWindow" (ByVal lpClassName As String, _
-                           ByVal lpWindowName As String) As IntPtr
+                           <MarshalAs(UnmanagedType.LPTStr)> ByVal lpWindowName As String) As IntPtr
 
     Public Form4_Top As String
     Public Form4_Left As String
@@ -112,6 +112,7 @@ Public Class Form4
         FileOpen(fileNo, fileName, OpenMode.Output)
         FileOpen(fileNo2, fileName2, OpenMode.Output)
 
+        fp4 = 0
         f = GetAllWindows()
         For k As Integer = 1 To f.Count
             Dim wnd As Collection = CType(f(k), Collection)
@@ -164,7 +165,8 @@ Public Class Form4
         Do Until sr.Peek() = -1
             tmp1 = sr.ReadLine()
             ' Matching is by substring, so a later line that also contains the key overwrites the
-            ' value. The value is the text between the first and second colon.
+            ' value. The value is the text between the first and second colon; for the time, which
+            ' holds a colon itself, all the text after the first.
             If InStr(tmp1, "16 strTitle : ") > 0 Then
                 Hamlog.mode_c = Trim(tmp1.Split(New String() {":"}, StringSplitOptions.None)(1))
             End If
@@ -178,7 +180,7 @@ Public Class Form4
                 Hamlog.my_c = Trim(tmp1.Split(New String() {":"}, StringSplitOptions.None)(1))
             End If
             If InStr(tmp1, "20 strTitle : ") > 0 Then
-                Hamlog.time_c = Trim(tmp1.Split(New String() {":"}, StringSplitOptions.None)(1))
+                Hamlog.time_c = Trim(tmp1.Split(New String() {":"}, 2, StringSplitOptions.None)(1))
             End If
             If InStr(tmp1, "21 strTitle : ") > 0 Then
                 Hamlog.date_c = Trim(tmp1.Split(New String() {":"}, StringSplitOptions.None)(1))
@@ -196,8 +198,8 @@ Public Class Form4
         Else
             Hamlog.ymd_utc = Replace("20" & Hamlog.date_c, "/", "")
         End If
-        Hamlog.hhmm_utc = Replace("19" & Hamlog.time_c, ":", "")
-        Hamlog.hhmm_utc = Replace("19" & hhmm_c, "U", "") & "00"
+        Hamlog.hhmm_utc = Replace(Hamlog.time_c, ":", "")
+        Hamlog.hhmm_utc = Replace(Hamlog.hhmm_utc, "U", "")
 
         ' Must run after freq_c is read and before BAND_a is built from band_c.
         Hamlog.freq_to_band()

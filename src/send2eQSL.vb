@@ -35,6 +35,11 @@ Module send2eQSL
         Dim to_send As String = System.Web.HttpUtility.UrlEncode(eqsl_qso_data_adif)
         Dim api_request As String = WebSiteURL_str & " " & to_send
 
+        FileOpen(fileNo5, importADIF_upload_adi_file_fullname, OpenMode.Output)
+        PrintLine(fileNo5, my_login_for_eoh_g)
+        PrintLine(fileNo5, last_qso_data_adif)
+        FileClose(fileNo5)
+
         '投稿するadifファイルをアップロードする
         My.Computer.Network.UploadFile(importADIF_upload_adi_file_fullname, api_request, login_id, login_password, False, 30000)
 
