@@ -43,6 +43,16 @@ Module Support
         Return send2eQSL.last_qso_data_adif
     End Function
 
+    ''' <summary>Puts a list at one of Form6's fixed paths. Under MONO_IOMAP=all, File.Exists looks
+    ''' for the file of exactly that name and the read maps the backslashes to folders, so the
+    ''' list goes into the folders and a link of the exact name points at it.</summary>
+    Sub PlaceList(fixedPath As String, lines As String())
+        Dim mapped As String = fixedPath.Replace("\", "/")
+        Directory.CreateDirectory(Path.GetDirectoryName(mapped))
+        File.WriteAllLines(mapped, lines)
+        Process.Start(New ProcessStartInfo("ln", "-sf " & mapped & " '" & fixedPath & "'") With {.UseShellExecute = False}).WaitForExit()
+    End Sub
+
     ''' <summary>The records that a stand-in's store holds, one a line.</summary>
     Function Store(service As String) As String
         Dim file As String = Path.Combine(StoreDir, service & ".adi")
