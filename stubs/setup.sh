@@ -13,7 +13,11 @@ mkdir -p "$out" "$store"
 chmod 1777 "$store"
 gcc -shared -fPIC -o "$out/libuser32.so" "$stubs/user32.c"
 gcc -shared -fPIC -o "$out/liburlmon.so" "$stubs/urlmon.c" -lcurl
-[ -e "$out/obroTra_settings.ini" ] || sed "s|@STUBS@|$stubs|" "$stubs/obroTra_settings.ini" > "$out/obroTra_settings.ini"
+# The build copies src's settings file, every value empty, beside the exe: that counts as none.
+settings="$out/obroTra_settings.ini"
+if [ ! -e "$settings" ] || cmp -s "$settings" "$stubs/../src/obroTra_settings.ini"; then
+    sed "s|@STUBS@|$stubs|" "$stubs/obroTra_settings.ini" > "$settings"
+fi
 
 grep -q "^127.0.0.1 $hosts\$" /etc/hosts || echo "127.0.0.1 $hosts" >> /etc/hosts
 
