@@ -54,11 +54,16 @@ def dupe_key(record):
     return (record["CALL"].upper(), record["QSO_DATE"], record["TIME_ON"], record["BAND"].lower())
 
 
+def missing(record):
+    """The first required field that the record lacks, or None."""
+    return next((name for name in REQUIRED if not record.get(name)), None)
+
+
 def accept(service, record):
     """Stores the record at the service: 'ok', 'dupe', or the name of a missing field."""
-    for name in REQUIRED:
-        if not record.get(name):
-            return name
+    absent = missing(record)
+    if absent:
+        return absent
     path = os.path.join(store_dir, service + ".adi")
     with lock:
         stored = []
