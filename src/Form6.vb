@@ -30,8 +30,9 @@ Public Class Form6
 
 
                 ' Both lists must stay index-aligned, because Button2 and Button4 read the suffix
-                ' at the index found for the call sign. Each line needs at least three comma
-                ' fields. The lists are not cleared here, so every click appends the file again.
+                ' at the index found for the call sign. A line with fewer than three comma fields
+                ' is skipped. The lists are not cleared here, so every click appends the file again.
+                If result.Length < 3 Then Continue Do
                 eQSLMember_ary.Add(result(0))     'コールサイン（大文字）
                 eQSLMember_AG_ary.Add(result(2))  'コールサイン + サフィックス
 

@@ -203,6 +203,7 @@ Module Module1
     Public Sub JA_or_DX_check_sub()
         'ja か dx かを判定するサブルーチン
         calls_chk = "FP/K0XYZ"
+        MyCheck_fp = 0
         MyCheck = calls_chk Like "7[J-N]#*"
         If (MyCheck = True) Then
             MyCheck_fp += 1

@@ -29,13 +29,13 @@ Module send2ClubLog
                 ServicePointManager.Expect100Continue = False
                 Dim request As HttpWebRequest = CType(HttpWebRequest.Create("https://clublog.org/realtime.php"), HttpWebRequest)
 
-                Dim my_email As String = "email=" & Clublog_mailaddress & "&"
-                Dim my_pswd As String = "password=" & Clublog_password & "&"
-                Dim my_callsign As String = "callsign=" & Clublog_callsign & "&"
-                Dim my_api_key As String = "api=" & my_api & "&"
+                Dim my_email As String = "email=" & HttpUtility.UrlEncode(Clublog_mailaddress) & "&"
+                Dim my_pswd As String = "password=" & HttpUtility.UrlEncode(Clublog_password) & "&"
+                Dim my_callsign As String = "callsign=" & HttpUtility.UrlEncode(Clublog_callsign) & "&"
+                Dim my_api_key As String = "api=" & HttpUtility.UrlEncode(my_api) & "&"
 
                 tmp3 = "<STATION_CALLSIGN:" & Len(Clublog_callsign).ToString & ">" & Clublog_callsign & " "
-                PostDataADIF = "adif=" & adif_tmp1 & tmp3 & adif_tmp2
+                PostDataADIF = "adif=" & HttpUtility.UrlEncode(adif_tmp1 & tmp3 & adif_tmp2)
 
                 postData = my_email & my_pswd & my_callsign & my_api_key & PostDataADIF & vbCrLf  '" & vbCrLf"を最後に入れなくてはならない
 
@@ -53,6 +53,7 @@ Module send2ClubLog
                 Dim response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
                 Dim rs = New StreamReader(response.GetResponseStream()).ReadToEnd()
                 result = rs.ToString
+                response.Close()
 
                 request = Nothing
                 response = Nothing

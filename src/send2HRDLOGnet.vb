@@ -41,11 +41,11 @@ Module send2HRDLOGnet
         tmp = "<STATION_CALLSIGN:" & Len(HRDLOGnet_user).ToString & ">" & HRDLOGnet_user & " "
         QSOADIF = adif_tmp1 & tmp & adif_tmp2
 
-        ' Fields are joined with & and the values are inserted as they stand.
-        postData = "Callsign=" & HRDLOGnet_user & _
-                "&Code=" & HRDLOGnet_UploadCode & _
-                "&App=" & AppInfo & _
-                "&ADIFData=" & QSOADIF
+        ' Fields are joined with & and each value is URL-encoded.
+        postData = "Callsign=" & System.Web.HttpUtility.UrlEncode(HRDLOGnet_user) & _
+                "&Code=" & System.Web.HttpUtility.UrlEncode(HRDLOGnet_UploadCode) & _
+                "&App=" & System.Web.HttpUtility.UrlEncode(AppInfo) & _
+                "&ADIFData=" & System.Web.HttpUtility.UrlEncode(QSOADIF)
 
         Dim cc As New CookieContainer
         Dim utf8enc As New UTF8Encoding()  'UTF8Encodingオブジェクトの生成
@@ -74,6 +74,8 @@ Module send2HRDLOGnet
         Dim resStream As Stream = wresp.GetResponseStream
         Dim sr As New StreamReader(resStream)
         Dim resText As String = sr.ReadToEnd()
+        sr.Close()
+        wresp.Close()
         ' Line breaks are removed so the tag search below sees one continuous string.
         buf = Replace(resText, vbCrLf, "")
         ' The result starts as OK. Any reply containing <insert> turns it to NG, whether or not
@@ -92,8 +94,10 @@ Module send2HRDLOGnet
 
         '<result>ng</result><error>既に登録されています</error></response>
         If InStr(HRDLOGnet_Label8_Text_str, "OK") > 0 Then
-            ' On success the label is cleared after 2 seconds. The string is then empty, so the
-            ' colour block below leaves the background as it was.
+            ' On success OK shows for 2 seconds and the label is then cleared. The string is then
+            ' empty, so the colour block below leaves the background as it was.
+            Form1.Label8.Text = HRDLOGnet_Label8_Text_str
+            Form1.Label8.Refresh()
             System.Threading.Thread.Sleep(2000)                                      'wait for 2000mS ; for ADIF label display
             HRDLOGnet_Label8_Text_str = ""
             Form1.Label8.Text = HRDLOGnet_Label8_Text_str

@@ -46,11 +46,17 @@ Module send2LoTW
         Proc1.StartInfo.Arguments = options & _
                                      """" & filePathAdidata & """"
 
-        Proc1.Start()
+        Try
+            Proc1.Start()
+        Catch
+            FileClose(fileNo2)
+            Throw
+        End Try
         ' Both streams are read to the end before WaitForExit, so the wait starts only after the
-        ' tool has closed them.
+        ' tool has closed them. The error stream is read alongside, so neither pipe fills.
+        Dim error1Task = Proc1.StandardError.ReadToEndAsync()
         Dim input1 As String = Proc1.StandardOutput.ReadToEnd
-        Dim error1 As String = Proc1.StandardError.ReadToEnd
+        Dim error1 As String = error1Task.Result
         Proc1.WaitForExit()
         Proc1.Close()
 
@@ -112,6 +118,7 @@ Module send2LoTW
     ''' </summary>
     Sub send_to_LoTW_sub_tmp()
         fileName1 = strPath & "results\send2LoTW_results.txt"
+        fp1 = 0
         If File.Exists(fileName1) Then
             GetLinesOfTextFile(fileName1)
             ' Scanning is skipped when LineCount_fp is 0.

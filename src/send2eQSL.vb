@@ -41,10 +41,16 @@ Module send2eQSL
         FileClose(fileNo5)
 
         '投稿するadifファイルをアップロードする
-        My.Computer.Network.UploadFile(importADIF_upload_adi_file_fullname, api_request, login_id, login_password, False, 30000)
+        Dim client As New System.Net.WebClient With {.Credentials = New System.Net.NetworkCredential(login_id, login_password)}
+        Dim reply As String = System.Text.Encoding.UTF8.GetString(client.UploadFile(api_request, importADIF_upload_adi_file_fullname))
 
-        eQSLcc_Label13_Text_str = " OK  "
-        eQSLcc_Label14_Text_str = "転送ＯＫ"
+        If InStr(reply, "Error") > 0 Then
+            eQSLcc_Label13_Text_str = " NG  "
+            eQSLcc_Label14_Text_str = "転送ＮＧ"
+        Else
+            eQSLcc_Label13_Text_str = " OK  "
+            eQSLcc_Label14_Text_str = "転送ＯＫ"
+        End If
 
         If send_num_str = "odd" Then
             If eQSLcc_Label13_Text_str = " OK  " Then

@@ -27,12 +27,12 @@ Module send_to_QRZcom
 
             Dim request As HttpWebRequest = WebRequest.Create("https://logbook.qrz.com/api")
 
-            Dim KEY As String = "KEY=" & QRZcomLogbook_API_key & "&"
+            Dim KEY As String = "KEY=" & System.Web.HttpUtility.UrlEncode(QRZcomLogbook_API_key) & "&"
             ' The RST fields follow adif_tmp1 directly; adif_tmp2 is not used for this service.
             tmp2 = adif_tmp1 & RST_SENT_a & RST_RCVD_a
             tmp3 = "<STATION_CALLSIGN:" & Len(QRZcomLogbook_callsign).ToString & ">" & QRZcomLogbook_callsign & " "
             QRZcomLogbook_last_qso_data_adif = tmp2 & tmp3 & "<EOR>"
-            PostDataADIF = "ACTION=INSERT&ADIF=" & QRZcomLogbook_last_qso_data_adif & "<eor>"
+            PostDataADIF = "ACTION=INSERT&ADIF=" & System.Web.HttpUtility.UrlEncode(QRZcomLogbook_last_qso_data_adif & "<eor>")
 
             ' KEY already ends with &, so it joins the ADIF fields into one form body.
             PostData = KEY & PostDataADIF & vbCrLf
@@ -55,6 +55,7 @@ Module send_to_QRZcom
 
             text = New StreamReader(response.GetResponseStream()).ReadToEnd()
             buf = text.ToString
+            response.Close()
 
             request = Nothing
             response = Nothing

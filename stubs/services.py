@@ -83,13 +83,8 @@ def first_record(adif):
 
 
 def parse_form(body):
-    """The callers send their form values raw, not URL-encoded: a field starts at an & that is
-    followed by a name and =."""
-    form = {}
-    for part in re.split(r"&(?=[A-Za-z_]+=)", body.strip()):
-        name, _, value = part.partition("=")
-        form[name] = value
-    return form
+    """A URL-encoded form body, decoded as the services decode it."""
+    return dict(urllib.parse.parse_qsl(body.strip(), keep_blank_values=True))
 
 
 def clublog(form):

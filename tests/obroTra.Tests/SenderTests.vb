@@ -12,7 +12,8 @@ Public Class SenderTests
         If Not main.Visible Then main.Show()
         auto_sent_to_eqsl = "No" : auto_sent_to_LoTW = "No" : auto_sent_to_ClubLog = "No"
         auto_sent_to_HRDLOGnet = "No" : auto_sent_to_QRZcomLogbook = "No" : eQScc_QSLMSG = "No"
-        ReadContact(reader, call_sign)
+        ' A report with a plus sign, as digital modes give, must reach the form-posting services.
+        ReadContact(reader, call_sign, report:="+05")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -30,6 +31,10 @@ Public Class SenderTests
         Assert.Equal(" OK  ", main.Label13.Text)
         Assert.Equal("転送ＯＫ : " & call_sign & ",20230514,1234,7.025,CW", main.Label14.Text)
         Assert.True(File.Exists(Path.Combine(OutDir, "results", "eQSL.cc_処理所要時間.txt")))
+        ' The service's error reply shows NG.
+        login_password = ""
+        main.Button3.PerformClick()
+        Assert.Equal(" NG  ", main.Label13.Text)
     End Sub
 
     <Fact>
@@ -38,7 +43,7 @@ Public Class SenderTests
         auto_sent_to_ClubLog = "Yes"
         main.Button3.PerformClick()
         Assert.Equal("転送ＯＫ", main.Label9.Text)
-        Assert.Contains("<CALL:6>" & call_sign & " ", Store("clublog"))
+        Assert.Contains("<RST_SENT:3>+05 ", Stored("clublog", call_sign))
         main.Button3.PerformClick()
         Assert.Equal("Dupej", main.Label9.Text)
     End Sub
@@ -62,7 +67,7 @@ Public Class SenderTests
         main.Button3.PerformClick()
         Assert.Equal("", main.Label8.Text)
         Assert.Equal("転送ＯＫ", HRDLOGnet_Label14_Text_str)
-        Assert.Contains("<CALL:6>" & call_sign & " ", Store("hrdlog"))
+        Assert.Contains("<RST_SENT:3>+05 ", Stored("hrdlog", call_sign))
         main.Button3.PerformClick()
         Assert.Equal(" NG  ", main.Label8.Text)
     End Sub
@@ -73,7 +78,7 @@ Public Class SenderTests
         auto_sent_to_QRZcomLogbook = "Yes"
         main.Button3.PerformClick()
         Assert.Equal(" OK  ", main.Label5.Text)
-        Assert.Contains("<CALL:6>" & call_sign & " ", Store("qrz"))
+        Assert.Contains("<RST_SENT:3>+05 ", Stored("qrz", call_sign))
         ' The refusal shows a modal MsgBox; the timer closes it.
         Using closer As New Timer With {.Interval = 200}
             AddHandler closer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.Close())

@@ -31,11 +31,11 @@ Module Support
 
     ''' <summary>Shows the contact in the stand-in window (children 16 to 22) and reads it with
     ''' Form4's Button1; returns the record.</summary>
-    Function ReadContact(form As Form4, call_sign As String, Optional time As String = "12:34U") As String
+    Function ReadContact(form As Form4, call_sign As String, Optional time As String = "12:34U", Optional report As String = "599") As String
         Dim windowFile As String = Path.Combine(OutDir, "tmp", "window.txt")
         Dim lines As New List(Of String) From {"TForm_A" & vbTab & "Logging program"}
         lines.AddRange(Enumerable.Range(1, 15).Select(Function(i) "TEdit" & vbTab & "other " & i))
-        lines.AddRange({"CW", "7.025", "599", "579", time, "23/05/14", call_sign}.Select(Function(t) "TEdit" & vbTab & t))
+        lines.AddRange({"CW", "7.025", report, "579", time, "23/05/14", call_sign}.Select(Function(t) "TEdit" & vbTab & t))
         File.WriteAllLines(windowFile, lines)
         Environment.SetEnvironmentVariable("OBROTRA_WINDOW_FILE", windowFile)
         If Not form.Visible Then form.Show()
@@ -57,5 +57,10 @@ Module Support
     Function Store(service As String) As String
         Dim file As String = Path.Combine(StoreDir, service & ".adi")
         Return If(IO.File.Exists(file), IO.File.ReadAllText(file), "")
+    End Function
+
+    ''' <summary>The record of that call in a stand-in's store.</summary>
+    Function Stored(service As String, call_sign As String) As String
+        Return Store(service).Split(CChar(vbLf)).First(Function(line) line.Contains("<CALL:6>" & call_sign & " "))
     End Function
 End Module
