@@ -124,7 +124,6 @@ Module send2LoTW
             ' Scanning is skipped when LineCount_fp is 0.
             If LineCount_fp > 0 Then
                 Using sr1 As New StreamReader(fileName1, System.Text.Encoding.Default)
-                    fp1 = 0
                     Do While sr1.Peek() <> -1                                          ': 最後の行ではない限り
                         tmp = sr1.ReadLine()                               'データを1行読み込む
                         ' This is a case-sensitive match on the exact status text, and the first
