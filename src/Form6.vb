@@ -23,9 +23,7 @@ Public Class Form6
             buf = sr.ReadLine   '２行目
             Do Until sr.Peek = -1
                 buf = sr.ReadLine
-                Dim csvStr(0) As String
-                csvStr(0) = ","
-                Dim result() As String = buf.Split(csvStr, StringSplitOptions.None)
+                Dim result() As String = buf.Split(","c)
                 tmp1 = Trim(result(0))
 
 
@@ -88,9 +86,7 @@ Public Class Form6
             fp = 0
             Do Until sr.Peek = -1
                 buf = sr.ReadLine
-                Dim csvStr(0) As String
-                csvStr(0) = ","
-                Dim result() As String = buf.Split(csvStr, StringSplitOptions.None)
+                Dim result() As String = buf.Split(","c)
                 tmp1 = Trim(result(0))
 
                 LoTW_user_ary.Add(result(0))
