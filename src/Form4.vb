@@ -115,7 +115,7 @@ Public Class Form4
         fp4 = 0
         f = GetAllWindows()
         For k As Integer = 1 To f.Count
-            Dim wnd As Collection = CType(f(k), Collection)
+            Dim wnd As Collection = f(k)
             If wnd.Count > 1 Then
                 Dim parentNode As TreeNode = Nothing
                 For p As Integer = 1 To wnd.Count

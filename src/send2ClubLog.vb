@@ -51,13 +51,11 @@ Module send2ClubLog
 
                 ' レスポンスの取得
                 Dim response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
-                Dim rs = New StreamReader(response.GetResponseStream()).ReadToEnd()
-                result = rs.ToString
+                result = New StreamReader(response.GetResponseStream()).ReadToEnd()
                 response.Close()
 
                 request = Nothing
                 response = Nothing
-                rs = Nothing
                 postData = ""
 
                 Clublog_Label9_Text_str = "転送ＯＫ"

@@ -62,7 +62,7 @@ Module send2HRDLOGnet
         wr.Referer = URL
         wr.UserAgent = "obroTra_s ver " & ver
 
-        wr.ContentLength = CType(byteData.Length, Long)     '送信するデータの長さを指定
+        wr.ContentLength = byteData.Length     '送信するデータの長さを指定
 
         Dim reqStream As Stream = wr.GetRequestStream       '送信するデータを書き込む
         reqStream.Write(byteData, 0, byteData.Length)
@@ -140,8 +140,8 @@ Module send2HRDLOGnet
         buff2 = Date.Now.ToString("HH時mm分ss秒")
         ' Append keeps every run's timing. The results folder must already exist.
         FileOpen(fileNo7, strPath & "results\HRDLOHnet_処理所要時間.txt", OpenMode.Append)
-        PrintLine(fileNo7, buff1.ToString & "  " & buff2.ToString)
-        PrintLine(fileNo7, "処理所要時間  =  " & lbuf.ToString)
+        PrintLine(fileNo7, buff1 & "  " & buff2)
+        PrintLine(fileNo7, "処理所要時間  =  " & lbuf)
         FileClose(fileNo7)
 
 

@@ -61,7 +61,7 @@ Module send2LoTW
         Proc1.Close()
 
         ' Only the error stream goes into the results file. Standard output is read but not kept.
-        PrintLine(fileNo2, error1.ToString)
+        PrintLine(fileNo2, error1)
         PrintLine(fileNo2, "--------------------------------------------------------")
         PrintLine(fileNo2, "Using obroTra_s.exe  ver " & ver & "  @EVVOTEC")
         PrintLine(fileNo2, "")
@@ -104,8 +104,8 @@ Module send2LoTW
         buff1 = Date.Now.ToString("yyyy年MM月dd日dddd")
         buff2 = Date.Now.ToString("HH時mm分ss秒")
         FileOpen(fileNo7, strPath & "results\LoTW_処理所要時間.txt", OpenMode.Append)
-        PrintLine(fileNo7, buff1.ToString & "  " & buff2.ToString)
-        PrintLine(fileNo7, "処理所要時間  =  " & lbuf.ToString)
+        PrintLine(fileNo7, buff1 & "  " & buff2)
+        PrintLine(fileNo7, "処理所要時間  =  " & lbuf)
         PrintLine(fileNo7, LoTW_Label14_Text_str)                                   'for adi_send - LoTW
         PrintLine(fileNo7, "---------------")
         PrintLine(fileNo7, "")

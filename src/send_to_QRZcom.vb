@@ -47,19 +47,16 @@ Module send_to_QRZcom
 
             ' Post Methodによるデータ送信
             Dim response As HttpWebResponse
-            Dim text As String
             Using stream As Stream = request.GetRequestStream()
                 stream.Write(data, 0, data.Length)
             End Using
             response = CType(request.GetResponse(), HttpWebResponse)
 
-            text = New StreamReader(response.GetResponseStream()).ReadToEnd()
-            buf = text.ToString
+            buf = New StreamReader(response.GetResponseStream()).ReadToEnd()
             response.Close()
 
             request = Nothing
             response = Nothing
-            text = Nothing
 
             ' OK here only means the HTTP call returned. The reply text is checked below.
             QRZcom_Label5_Text_str = " OK  "                                            'for QSO-Log Send to QRZcom
@@ -102,7 +99,7 @@ Module send_to_QRZcom
 
             tmp2 = "QRZ.com Logbook 自動転送に失敗しました。" & vbCrLf
             tmp2 = tmp2 & vbCrLf
-            tmp2 = tmp2 & buf.ToString & vbCrLf
+            tmp2 = tmp2 & buf & vbCrLf
             tmp2 = tmp2 & vbCrLf
             tmp2 = tmp2 & strPath & "QRZcomLogbook_error.txt　を" & vbCrLf       'created at 2020/09/10
             tmp2 = tmp2 & "メールで support@logbook.example 宛に連絡下さい。" & vbCrLf
@@ -113,7 +110,7 @@ Module send_to_QRZcom
             ' Output mode keeps only the latest failure in the error file.
             FileOpen(fileNo13, strPath & "QRZcomLogbook_error.txt", OpenMode.Output)     'created at 2020/09/10
             PrintLine(fileNo13, "メールで support@logbook.example 宛に連絡下さい。")
-            PrintLine(fileNo13, buf.ToString)
+            PrintLine(fileNo13, buf)
             FileClose(fileNo13)
         End If
 
@@ -143,8 +140,8 @@ Module send_to_QRZcom
         buff2 = Date.Now.ToString("HH時mm分ss秒")
         ' Append keeps every run. The results folder must already exist.
         FileOpen(fileNo7, strPath & "results\QRZcomLogbook_処理所要時間.txt", OpenMode.Append)
-        PrintLine(fileNo7, buff1.ToString & "  " & buff2.ToString)
-        PrintLine(fileNo7, "処理所要時間  =  " & lbuf.ToString)
+        PrintLine(fileNo7, buff1 & "  " & buff2)
+        PrintLine(fileNo7, "処理所要時間  =  " & lbuf)
         PrintLine(fileNo7, QRZcom_Label14_Text_str)
         PrintLine(fileNo7, "---------------")
         PrintLine(fileNo7, "")
