@@ -71,7 +71,7 @@ Public Class Form1
         End If
         If auto_sent_to_LoTW = "Yes" Then
             send_to_LoTW_sub()
-            send_to_LoTW_sub_tmp()
+            check_LoTW_results_sub()
         End If
         If auto_sent_to_ClubLog = "Yes" Then
             send_to_ClubLog_sub()

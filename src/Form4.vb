@@ -216,17 +216,17 @@ Public Class Form4
         Hamlog.RST_SENT_a = "<RST_SENT:" & Len(Hamlog.his_c).ToString() & ">" & Hamlog.his_c & " "
         Hamlog.RST_RCVD_a = "<RST_RCVD:" & Len(Hamlog.my_c).ToString() & ">" & Hamlog.my_c & " "
 
-        Hamlog.adif_tmp1 = Hamlog.CALL_a & Hamlog.QSO_DATE_a & Hamlog.TIME_ON_a & Hamlog.BAND_a & Hamlog.FREQ_a & Hamlog.MODE_a
+        Hamlog.adif_head = Hamlog.CALL_a & Hamlog.QSO_DATE_a & Hamlog.TIME_ON_a & Hamlog.BAND_a & Hamlog.FREQ_a & Hamlog.MODE_a
         ' Only the exact string "Yes" adds the QSL message. The record always ends with <EOR>.
         If eQScc_QSLMSG = "Yes" Then
             QSLMSG_a = "<QSLMSG:" & Len(QSLMSG_str).ToString() & ">" & QSLMSG_str & " "
-            Hamlog.adif_tmp2 = Hamlog.RST_SENT_a & Hamlog.RST_RCVD_a & QSLMSG_a & "<EOR>"
+            Hamlog.adif_tail = Hamlog.RST_SENT_a & Hamlog.RST_RCVD_a & QSLMSG_a & "<EOR>"
         Else
             QSLMSG_a = ""
-            Hamlog.adif_tmp2 = Hamlog.RST_SENT_a & Hamlog.RST_RCVD_a & "<EOR>"
+            Hamlog.adif_tail = Hamlog.RST_SENT_a & Hamlog.RST_RCVD_a & "<EOR>"
         End If
 
-        send2eQSL.last_qso_data_adif = Hamlog.adif_tmp1 & Hamlog.adif_tmp2
+        send2eQSL.last_qso_data_adif = Hamlog.adif_head & Hamlog.adif_tail
 
         Label1.Text = "終了"
     End Sub

@@ -5,7 +5,8 @@ Module Hamlog
     Public mode_c, freq_c, his_c, my_c, time_c, date_c, call_c, band_c As String
     Public ymd_utc, hhmm_utc As String
     Public CALL_a, QSO_DATE_a, TIME_ON_a, BAND_a, FREQ_a, MODE_a, RST_SENT_a, RST_RCVD_a As String
-    Public adif_tmp1, adif_tmp2 As String
+    ' The record's fields before a sender's STATION_CALLSIGN (call to mode) and after it (reports to <EOR>).
+    Public adif_head, adif_tail As String
     Public send_csv As String
 
     ' The lower edge of each band in MHz and its ADIF name.

@@ -35,7 +35,7 @@ Module send2ClubLog
                 Dim my_api_key As String = "api=" & HttpUtility.UrlEncode(my_api) & "&"
 
                 tmp3 = "<STATION_CALLSIGN:" & Len(Clublog_callsign).ToString & ">" & Clublog_callsign & " "
-                PostDataADIF = "adif=" & HttpUtility.UrlEncode(adif_tmp1 & tmp3 & adif_tmp2)
+                PostDataADIF = "adif=" & HttpUtility.UrlEncode(adif_head & tmp3 & adif_tail)
 
                 postData = my_email & my_pswd & my_callsign & my_api_key & PostDataADIF & vbCrLf  '" & vbCrLf"を最後に入れなくてはならない
 

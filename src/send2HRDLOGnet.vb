@@ -39,7 +39,7 @@ Module send2HRDLOGnet
         ' The ADIF length prefix is the character count of the callsign: a 6-character callsign
         ' gives <STATION_CALLSIGN:6>, then the callsign and a space.
         tmp = "<STATION_CALLSIGN:" & Len(HRDLOGnet_user).ToString & ">" & HRDLOGnet_user & " "
-        QSOADIF = adif_tmp1 & tmp & adif_tmp2
+        QSOADIF = adif_head & tmp & adif_tail
 
         ' Fields are joined with & and each value is URL-encoded.
         postData = "Callsign=" & System.Web.HttpUtility.UrlEncode(HRDLOGnet_user) & _

@@ -26,7 +26,7 @@ Module send2LoTW
         FileClose(fileNo5)
 
         fileName1 = strPath & "results\send2LoTW_results.txt"
-        ' This file is overwritten on every run. send_to_LoTW_sub_tmp scans it for the tool's
+        ' This file is overwritten on every run. check_LoTW_results_sub scans it for the tool's
         ' final status.
         FileOpen(fileNo2, fileName1, OpenMode.Output)
 
@@ -71,7 +71,7 @@ Module send2LoTW
         FileClose(fileNo2)
 
         ' This is set to OK without looking at the tool's output. Parsing the results file is left
-        ' to send_to_LoTW_sub_tmp.
+        ' to check_LoTW_results_sub.
         LoTW_Label6_Text_str = " OK  "                                              'for adi_send - LoTW
         LoTW_Label14_Text_str = "転送ＯＫ"                                            'for adi_send - LoTW
         If send_num_str = "odd" Then
@@ -116,7 +116,7 @@ Module send2LoTW
     ''' Reads the results file and sets the LoTW strings to OK only when the tool wrote Final
     ''' Status: Success(0). Form1 labels are updated only on success.
     ''' </summary>
-    Sub send_to_LoTW_sub_tmp()
+    Sub check_LoTW_results_sub()
         fileName1 = strPath & "results\send2LoTW_results.txt"
         fp1 = 0
         If File.Exists(fileName1) Then

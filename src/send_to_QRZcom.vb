@@ -28,8 +28,8 @@ Module send_to_QRZcom
             Dim request As HttpWebRequest = WebRequest.Create("https://logbook.qrz.com/api")
 
             Dim KEY As String = "KEY=" & System.Web.HttpUtility.UrlEncode(QRZcomLogbook_API_key) & "&"
-            ' The RST fields follow adif_tmp1 directly; adif_tmp2 is not used for this service.
-            tmp2 = adif_tmp1 & RST_SENT_a & RST_RCVD_a
+            ' The RST fields follow adif_head directly; adif_tail is not used for this service.
+            tmp2 = adif_head & RST_SENT_a & RST_RCVD_a
             tmp3 = "<STATION_CALLSIGN:" & Len(QRZcomLogbook_callsign).ToString & ">" & QRZcomLogbook_callsign & " "
             QRZcomLogbook_last_qso_data_adif = tmp2 & tmp3 & "<EOR>"
             PostDataADIF = "ACTION=INSERT&ADIF=" & System.Web.HttpUtility.UrlEncode(QRZcomLogbook_last_qso_data_adif & "<eor>")

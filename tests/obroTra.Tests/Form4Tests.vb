@@ -18,7 +18,7 @@ Public Class Form4Tests
         form.Button1.PerformClick()
         Assert.Equal("<CALL:6>JA1ABC <QSO_DATE:8>20230514 <TIME_ON:4>1234 <BAND:3>40m <FREQ:5>7.025 <MODE:2>CW <RST_SENT:3>599 <RST_RCVD:3>579 <EOR>",
                      send2eQSL.last_qso_data_adif)
-        Assert.Equal("<CALL:6>JA1ABC <QSO_DATE:8>20230514 <TIME_ON:4>1234 <BAND:3>40m <FREQ:5>7.025 <MODE:2>CW ", Hamlog.adif_tmp1)
+        Assert.Equal("<CALL:6>JA1ABC <QSO_DATE:8>20230514 <TIME_ON:4>1234 <BAND:3>40m <FREQ:5>7.025 <MODE:2>CW ", Hamlog.adif_head)
         Assert.Equal("終了", form.Label1.Text)
     End Sub
 
