@@ -72,8 +72,8 @@ Module Module2
             sWindowText = StripNulls(lpWindowText)
 
             Dim colWindowInfo As New Collection
-            colWindowInfo.Add(New Object() {hWnd, sClassName, sWindowText}, Nothing, Nothing, Nothing)
-            colWindows.Add(colWindowInfo, Nothing, Nothing, Nothing)
+            colWindowInfo.Add(New Object() {hWnd, sClassName, sWindowText})
+            colWindows.Add(colWindowInfo)
         End If
         EnumWindowsProc = 1
     End Function
@@ -101,7 +101,7 @@ Module Module2
         lngRet2 = lngRet
 
         'コレクションに追加
-        colWindows.Item(lParam).Add(New Object() {hWnd, sClassName, sWindowText}, Nothing, Nothing, Nothing)
+        colWindows.Item(lParam).Add(New Object() {hWnd, sClassName, sWindowText})
         EnumChildWindowsProc = 1
     End Function
     Private Function StripNulls(bytOrg() As Byte) As String
